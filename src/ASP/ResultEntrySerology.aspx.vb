@@ -11,6 +11,7 @@ Namespace ASP
     ''' </summary>
     Public Class labresult_resultentryserology_aspx
         Inherits Global.LabResult_ResultEntrySerology
+        Implements System.Web.SessionState.IRequiresSessionState
 
         ''' <summary>
         ''' These are shared across all instances of the page for the life of the application
@@ -948,8 +949,9 @@ Namespace ASP
             Me.updAntiBiotics = ctrl
             ctrl.TemplateControl = Me
             ctrl.ContentTemplate = New CompiledTemplateBuilder(New BuildTemplateMethod(AddressOf Me.__BuildControl__control4))
-            ' The UpdatePanel renders as a div, and this style is applied to that div.
-            CType(ctrl, IAttributeAccessor).SetAttribute("style", "overflow: auto; margin-top: 5px;")
+            ' The UpdatePanel renders as a div, and this style is applied to that div where the
+            ' framework's UpdatePanel takes attributes (Mono's does not; the page's CSS carries it).
+            TryCast(CObj(ctrl), IAttributeAccessor)?.SetAttribute("style", "overflow: auto; margin-top: 5px;")
             ctrl.ID = "updAntiBiotics"
             Return ctrl
         End Function
