@@ -16,6 +16,7 @@ PIDS=()
 install() {
     local missing=()
     for p in $PACKAGES; do dpkg -s "$p" >/dev/null 2>&1 || missing+=("$p"); done
+    command -v npm >/dev/null || missing+=(npm)
     if [ ${#missing[@]} -gt 0 ]; then
         apt-get update -qq
         DEBIAN_FRONTEND=noninteractive apt-get install -y -qq "${missing[@]}" >/dev/null
@@ -23,6 +24,7 @@ install() {
 }
 
 build() {
+    (cd "$ROOT/src" && npm ci --no-audit --no-fund >/dev/null)
     dotnet build "$ROOT/src/App.vbproj" -nologo -v q
 }
 
