@@ -75,6 +75,15 @@ Public Class Site
         Return PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", target}})
     End Function
 
+    ''' <summary>Picks the Blood specimen as the picker does, then presses Save (the hidden btnTempSave).</summary>
+    Public Function Save(Optional ByVal changes As Dictionary(Of String, String) = Nothing) As String
+        Dim form As New Dictionary(Of String, String) From {{"txtSpecimen", "Blood"}, {"hidSpecimenCode", "SP01"}, {"btnTempSave", ""}}
+        For Each change In If(changes, form)
+            form(change.Key) = change.Value
+        Next
+        Return PostBack(form)
+    End Function
+
     Public Shared Function Attribute(ByVal tag As String, ByVal name As String) As String
         Dim found As Match = Regex.Match(tag, "\s" & name & "=""([^""]*)""")
         Return If(found.Success, found.Groups(1).Value, Nothing)
