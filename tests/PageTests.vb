@@ -52,4 +52,23 @@ Public Class PageTests
         Assert.NotNull(browser.Element("DvSample"))
     End Sub
 
+    <Fact>
+    Public Sub VipPatientIsMarked()
+        Dim bill As String = Site.NewBill()
+        Site.Query("UPDATE patient SET ttc_pttype = 'VI' WHERE pt_no = @p0", bill)
+        Dim browser As Site = Site.SignIn("U01")
+        browser.Open(bill)
+        Assert.Contains("<div id=""DivPtype"" class=""vipStyle Legend LGShadow"">VIP</div>", browser.Html)
+        Assert.Contains("checked=", browser.Element("ChkHideresult"))
+    End Sub
+
+    <Fact>
+    Public Sub ElapsedTimeIsColouredAgainstTheProcedureDuration()
+        Dim browser As Site = Site.SignIn("U01")
+        For Each sample As (Age As Integer, Colour As String) In {(300, "red"), (130, "yellow"), (30, Nothing)}
+            browser.Open(Site.NewBill(sampleAge:=sample.Age))
+            Assert.Equal(If(sample.Colour Is Nothing, Nothing, "background-color:" & sample.Colour & ";"), Site.Attribute(browser.Element("DivSampleTime"), "style"))
+        Next
+    End Sub
+
 End Class

@@ -84,14 +84,35 @@ Public Class Site
         Return PostBack(form)
     End Function
 
+    ''' <summary>The posted name of the antibiotics list's footer field, such as txtdoze or imgAdd.</summary>
+    Public Function Footer(ByVal field As String) As String
+        Return Regex.Matches(Html, "name=""(RptItemDetails\$ctl\d+\$" & field & ")""").Last().Groups(1).Value
+    End Function
+
+    ''' <summary>The list's shown rows, each as "code|dose|duration", with the posted name of the row.</summary>
+    Public Function Antibiotics() As Dictionary(Of String, String)
+        Dim rows As New Dictionary(Of String, String)
+        For Each row As Match In Regex.Matches(Html, "name=""(RptItemDetails\$ctl\d+)\$hidantibioticscodes""")
+            Dim prefix As String = row.Groups(1).Value
+            rows(Value(prefix & "$hidantibioticscodes") & "|" & Value(prefix & "$hiddoze") & "|" & Value(prefix & "$hidduration")) = prefix
+        Next
+        Return rows
+    End Function
+
+    ''' <summary>Fills the footer as the antibiotic picker does, then clicks its Add button.</summary>
+    Public Function AddAntibiotic(ByVal code As String, ByVal name As String, ByVal dose As String) As String
+        Return PostBack(New Dictionary(Of String, String) From {{Footer("txtantbioticsname"), name}, {Footer("hidantbioticscode"), code},
+                                                                {Footer("txtdoze"), dose}, {Footer("txtduration"), "5 days"}, {Footer("imgAdd") & ".x", "5"}})
+    End Function
+
     Public Shared Function Attribute(ByVal tag As String, ByVal name As String) As String
         Dim found As Match = Regex.Match(tag, "\s" & name & "=""([^""]*)""")
         Return If(found.Success, found.Groups(1).Value, Nothing)
     End Function
 
-    ''' <summary>The tag of the element with that id (or whose id ends with it), or Nothing.</summary>
+    ''' <summary>The tag of the element whose id or name is (or ends with) the one given, or Nothing.</summary>
     Public Function Element(ByVal id As String) As String
-        Dim found As Match = Regex.Match(Html, "<(input|div|textarea|label)[^>]*\sid=""[^""]*" & id & """[^>]*>")
+        Dim found As Match = Regex.Match(Html, "<(input|div|textarea|label)[^>]*\s(id|name)=""[^""]*" & Regex.Escape(id) & """[^>]*>")
         Return If(found.Success, found.Value, Nothing)
     End Function
 
