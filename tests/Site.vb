@@ -78,7 +78,7 @@ Public Class Site
     ''' <summary>Picks the Blood specimen as the picker does, then presses Save (the hidden btnTempSave).</summary>
     Public Function Save(Optional ByVal changes As Dictionary(Of String, String) = Nothing) As String
         Dim form As New Dictionary(Of String, String) From {{"txtSpecimen", "Blood"}, {"hidSpecimenCode", "SP01"}, {"btnTempSave", ""}}
-        For Each change In If(changes, form)
+        For Each change In If(changes, New Dictionary(Of String, String))
             form(change.Key) = change.Value
         Next
         Return PostBack(form)
