@@ -169,7 +169,7 @@ Public Class LabResult_ResultEntrySerology
                 If (Not IsDBNull(ResultTable.Rows(0)("PTN_DAYAGE")) AndAlso ResultTable.Rows(0)("PTN_DAYAGE") > 0) Then
                     ptAgeString = ptAgeString & ResultTable.Rows(0)("PTN_DAYAGE").ToString() & "D"
                 End If
-                If (Not IsNothing(ResultTable.Rows(0)("BMC_IPOP"))) Then
+                If (Not IsDBNull(ResultTable.Rows(0)("BMC_IPOP"))) Then
                     If ResultTable.Rows(0)("BMC_IPOP").Trim.Length > 0 Then
                         Select Case (ResultTable.Rows(0)("BMC_IPOP").Trim)
                             Case "I"
@@ -454,11 +454,15 @@ Public Class LabResult_ResultEntrySerology
             End If
 
             If Not _genFn.ConvertToDate(txtDateReceived.Value, MicroSco.ReceivedDate, "dd/MM/yyyy") Then
-                Throw New Exception("Error On Received date")
+                _genFn.RunScript(Me, "ShowError('Warning','Please enter a valid received date');", True)
+                txtDateReceived.Focus()
+                Exit Sub
             End If
             If txtDateCollection.Value.Trim.Length > 0 Then
                 If Not _genFn.ConvertToDate(txtDateCollection.Value.Trim(), MicroSco.ClinicalReceivedDate, "dd/MM/yyyy hh:mm:ss tt") Then
-                    Throw New Exception("Error on Collected date ")
+                    _genFn.RunScript(Me, "ShowError('Warning','Please enter a valid collection date');", True)
+                    txtDateCollection.Focus()
+                    Exit Sub
                 End If
             Else
                 MicroSco.ClinicalReceivedDate = DateTime.MinValue
@@ -466,7 +470,8 @@ Public Class LabResult_ResultEntrySerology
             _genFn.ConvertToDate(DateTime.Now.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture), MicroSco.ProvisionalReceivedDate, "dd/MM/yyyy")
             Dim BillDateTime As Date = New Date
             If ((DivBillDate.InnerText.Trim.Length > 0)) AndAlso Not _genFn.ConvertToDate(DivBillDate.InnerText.Trim(), BillDateTime, "dd/MM/yyyy") Then
-                Throw New Exception("Error on Bill date Format ")
+                _genFn.RunScript(Me, "ShowError('Warning','Error on bill date format');", True)
+                Exit Sub
             End If
             If Not IsNothing(BillDateTime) Then
                 If MicroSco.ReceivedDate < BillDateTime Then
@@ -475,7 +480,7 @@ Public Class LabResult_ResultEntrySerology
                     Exit Sub
                 End If
 
-                If MicroSco.ClinicalReceivedDate < BillDateTime Then
+                If MicroSco.ClinicalReceivedDate <> DateTime.MinValue AndAlso MicroSco.ClinicalReceivedDate < BillDateTime Then
                     _genFn.RunScript(Me, "ShowError('Warning','Collection date should be grater than billed date');", True)
                     txtDateCollection.Focus()
                     Exit Sub

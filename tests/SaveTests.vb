@@ -14,12 +14,19 @@ Public Class SaveTests
     End Sub
 
     <Fact>
-    Public Sub SaveRefusesAReceivedDateBeforeTheBillDate()
+    Public Sub SaveChecksTheDatesAndTakesAnEmptyCollectionDate()
         Dim browser As Site = Site.SignIn("U01")
         browser.Open(Site.NewBill())
-        Dim billDate As Date = Date.ParseExact(Text.RegularExpressions.Regex.Match(browser.Html, "id=""DivBillDate""[^>]*>([^<]*)<").Groups(1).Value, "dd/MM/yyyy", Nothing)
-        browser.Save(New Dictionary(Of String, String) From {{"txtDateReceived", billDate.AddDays(-1).ToString("dd/MM/yyyy")}})
+        Dim billDate As String = Text.RegularExpressions.Regex.Match(browser.Html, "id=""DivBillDate""[^>]*>([^<]*)<").Groups(1).Value
+        browser.Save(New Dictionary(Of String, String) From {{"txtDateReceived", Date.ParseExact(billDate, "dd/MM/yyyy", Nothing).AddDays(-1).ToString("dd/MM/yyyy")}})
         Assert.Equal({"Received date should be grater than billed date"}, browser.Messages())
+        browser.Save(New Dictionary(Of String, String) From {{"txtDateReceived", "31/02/2026"}})
+        Assert.Equal({"Please enter a valid received date"}, browser.Messages())
+        browser.Save(New Dictionary(Of String, String) From {{"txtDateReceived", billDate}, {"txtDateCollection", "19-12-2026"}})
+        Assert.Equal({"Please enter a valid collection date"}, browser.Messages())
+        browser.Save(New Dictionary(Of String, String) From {{"txtDateReceived", billDate}, {"txtDateCollection", ""}})
+        Assert.Equal({"Data saved successfully"}, browser.Messages())
+        Assert.Equal("", browser.Value("txtDateCollection"))
     End Sub
 
     <Fact>

@@ -67,8 +67,9 @@ Namespace Cylaza.Mediware.CAS.Domain
         End Function
 
         ''' <summary>
-        ''' Saves the entry, its antibiotics and its result's flags in one transaction. A verified
-        ''' result (TSC_CHECKED "Y") is left as it is and answered "C" with the test's name.
+        ''' Saves the entry, its antibiotics and its result's flags in one transaction; an empty
+        ''' collection date (DateTime.MinValue) is stored as none. A verified result (TSC_CHECKED "Y")
+        ''' is left as it is and answered "C" with the test's name.
         ''' </summary>
         Public Function SaveMicroscopyResultEntry(ByVal entry As MicroscopyResult) As MicroscopyResult
             Try
@@ -82,7 +83,7 @@ Namespace Cylaza.Mediware.CAS.Domain
                         entry.ReturnRemark = checkedTest.ToString()
                         Return entry
                     End If
-                    Dim fields() As Object = {entry.BillNo, entry.BmcCnt, entry.PdCode, entry.LabNo, entry.ReceivedDate, entry.ClinicalReceivedDate, entry.ProvisionalReceivedDate,
+                    Dim fields() As Object = {entry.BillNo, entry.BmcCnt, entry.PdCode, entry.LabNo, entry.ReceivedDate, If(entry.ClinicalReceivedDate = Date.MinValue, DBNull.Value, CObj(entry.ClinicalReceivedDate)), entry.ProvisionalReceivedDate,
                                               entry.SpecimenCode, entry.Site, entry.ClinicalData, entry.ProvisionalDiagnosis, entry.PreliminaryReport, entry.FinalReport,
                                               entry.Opinion, entry.EntryDone, entry.MultiHospitalCode, entry.UserCode, entry.OuCode, entry.Slno}
                     If entry.Mode = "Edit" Then
