@@ -80,16 +80,11 @@ Public Class LabResult_ResultEntrySerology
     End Sub
     Private Sub LoadRights()
         Dim MenuBll As MenuBLL = New MenuBLL()
-        Dim dtrights As DataTable = New DataTable()
-        Dim strWhere As New System.Text.StringBuilder
-        Dim strError As String = ""
-        dtrights = MenuBll.GetUserMenuData(Session("HoCode"), Session("UserCode"), Session("UserName"), "LR", "S", "")
+        Dim dtrights As DataTable = MenuBll.GetUserMenuData(Session("HoCode"), Session("UserCode"), Session("UserName"), "LR", "S", "")
         ViewState("Rights") = dtrights
-        Dim entitySet As Cylaza.Mediware.CAS.Core.LABParameterSettingDTO = New Cylaza.Mediware.CAS.Core.LABParameterSettingDTO()
         Dim BillLab As LabResultBLL = New LabResultBLL()
-        Dim General As GenFunction = New GenFunction
-        General.CheckSession()
-        entitySet = BillLab.GetLabParameter(Session("HoCode"), Session("LbCode"))
+        _genFn.CheckSession()
+        Dim entitySet As LABParameterSettingDTO = BillLab.GetLabParameter(Session("HoCode"), Session("LbCode"))
         Dim WorklistRequired As Char = entitySet.WorkListRequired
 
         If WorklistRequired = "Y" Then
@@ -134,8 +129,7 @@ Public Class LabResult_ResultEntrySerology
     End Sub
     Private Sub LoadLabResult()
         Try
-            Dim ResultTable As New DataTable
-            Dim sampleTable As New DataTable
+            Dim ResultTable As DataTable
             Dim BmcSlno As String
             Dim bmcCnt As String
             Dim strPatName As String
@@ -151,7 +145,6 @@ Public Class LabResult_ResultEntrySerology
             Dim sexText As String
             Dim ptAgeString As String
 
-            ResultTable = New System.Data.DataTable
             strPatName = ""
             ResultTable = _labBLL.GetNormalValueResult(BmcSlno, "", LbCode, Session("HoCode"), PDCode, bmcCnt, "", "")
 
@@ -252,17 +245,13 @@ Public Class LabResult_ResultEntrySerology
 
                 lblProcedure.InnerText = IIf(Not IsDBNull(ResultTable.Rows(0)("Test")), ResultTable.Rows(0)("Test"), 0)
             End If
-            Dim CntTo As Integer = 0
-            CntTo = 0
-            CntTo = DirectCast(ViewState("Rights"), DataTable).Select("CMENU_UNIQUEID='ALLOW_LABTECH_CHANGE'").Count()
+            Dim CntTo As Integer = DirectCast(ViewState("Rights"), DataTable).Select("CMENU_UNIQUEID='ALLOW_LABTECH_CHANGE'").Count()
             If CntTo > 0 Then
                 txtDoneBy.Disabled = False
             Else
                 txtDoneBy.Disabled = True
             End If
-            Dim CntProvisional As Integer
-            CntProvisional = 0
-            CntProvisional = DirectCast(ViewState("Rights"), DataTable).Select("CMENU_UNIQUEID='PROVI_RESULTMARK_INENTRY'").Count()
+            Dim CntProvisional As Integer = DirectCast(ViewState("Rights"), DataTable).Select("CMENU_UNIQUEID='PROVI_RESULTMARK_INENTRY'").Count()
             If CntProvisional > 0 Then
                 chkproresult.Enabled = True
             Else
@@ -300,22 +289,19 @@ Public Class LabResult_ResultEntrySerology
                         Exit Sub
                     End If
                     ticon = Nothing
-                    Dim ObjType As Repeater
-                    ObjType = RptItemDetails
                     For i = 0 To RptItemDetails.Items.Count - 1
                         dr = dt.NewRow
-                        dr("AntbioticsName") = DirectCast(ObjType.Items(i).FindControl("hidantibioticsnames"), HtmlInputHidden).Value
+                        dr("AntbioticsName") = DirectCast(RptItemDetails.Items(i).FindControl("hidantibioticsnames"), HtmlInputHidden).Value
 
-                        dr("AntbioticsCode") = DirectCast(ObjType.Items(i).FindControl("hidantibioticscodes"), HtmlInputHidden).Value
+                        dr("AntbioticsCode") = DirectCast(RptItemDetails.Items(i).FindControl("hidantibioticscodes"), HtmlInputHidden).Value
 
-                        dr("Doze") = DirectCast(ObjType.Items(i).FindControl("hiddoze"), HtmlInputHidden).Value
+                        dr("Doze") = DirectCast(RptItemDetails.Items(i).FindControl("hiddoze"), HtmlInputHidden).Value
 
-                        dr("Duration") = DirectCast(ObjType.Items(i).FindControl("hidduration"), HtmlInputHidden).Value
-                        dr("Saved") = DirectCast(ObjType.Items(i).FindControl("hidSaved"), HtmlInputHidden).Value
-                        dr("Removed") = DirectCast(ObjType.Items(i).FindControl("hidRemoved"), HtmlInputHidden).Value
+                        dr("Duration") = DirectCast(RptItemDetails.Items(i).FindControl("hidduration"), HtmlInputHidden).Value
+                        dr("Saved") = DirectCast(RptItemDetails.Items(i).FindControl("hidSaved"), HtmlInputHidden).Value
+                        dr("Removed") = DirectCast(RptItemDetails.Items(i).FindControl("hidRemoved"), HtmlInputHidden).Value
                         dt.Rows.Add(dr)
                     Next
-                    ObjType = Nothing
                     Dim txticon As Control = RptItemDetails.Controls(RptItemDetails.Controls.Count - 1).Controls(0)
 
                     If Not dt.Select("AntbioticsCode='" & DirectCast(txticon.FindControl("hidantbioticscode"), HtmlInputHidden).Value & "'").Count = 0 And hdnMode.Value = "E" Then
@@ -354,10 +340,9 @@ Public Class LabResult_ResultEntrySerology
 
                 Case "EditItem"
                     hdnMode.Value = "E"
-                    Dim ObjType As Repeater = RptItemDetails
                     dt.Clear()
                     For k = 0 To RptItemDetails.Items.Count - 1
-                        If e.CommandArgument = DirectCast(ObjType.Items(k).FindControl("hidItemSlno"), HtmlInputHidden).Value Then
+                        If e.CommandArgument = DirectCast(RptItemDetails.Items(k).FindControl("hidItemSlno"), HtmlInputHidden).Value Then
                             Dim ticon As Control = RptItemDetails.Controls(RptItemDetails.Controls.Count - 1).Controls(0)
                             DirectCast(ticon.FindControl("txtantbioticsname"), HtmlInputText).Value = DirectCast(RptItemDetails.Items(k).FindControl("hidantibioticsnames"), HtmlInputHidden).Value
                             DirectCast(ticon.FindControl("hidantbioticscode"), HtmlInputHidden).Value = DirectCast(RptItemDetails.Items(k).FindControl("hidantibioticscodes"), HtmlInputHidden).Value
@@ -368,30 +353,27 @@ Public Class LabResult_ResultEntrySerology
                         End If
 
                     Next
-                    ObjType = Nothing
                 Case "DeleteItem"
 
-                    Dim ObjType As Repeater
-                    ObjType = RptItemDetails
                     dt.Clear()
 
                     'If we click on DeleteItem then as per the condition in the If block remove it from dt i.e., removing from the repeater control.
                     For j = 0 To RptItemDetails.Items.Count - 1
-                        If e.CommandArgument <> DirectCast(ObjType.Items(j).FindControl("hidItemSlno"), HtmlInputHidden).Value Or DirectCast(ObjType.Items(j).FindControl("hidSaved"), HtmlInputHidden).Value = 1 Then
+                        If e.CommandArgument <> DirectCast(RptItemDetails.Items(j).FindControl("hidItemSlno"), HtmlInputHidden).Value Or DirectCast(RptItemDetails.Items(j).FindControl("hidSaved"), HtmlInputHidden).Value = 1 Then
                             dr = dt.NewRow
-                            dr("AntbioticsName") = DirectCast(ObjType.Items(j).FindControl("hidantibioticsnames"), HtmlInputHidden).Value
-                            dr("AntbioticsCode") = DirectCast(ObjType.Items(j).FindControl("hidantibioticscodes"), HtmlInputHidden).Value
-                            dr("Doze") = DirectCast(ObjType.Items(j).FindControl("hiddoze"), HtmlInputHidden).Value
-                            dr("Duration") = DirectCast(ObjType.Items(j).FindControl("hidduration"), HtmlInputHidden).Value
+                            dr("AntbioticsName") = DirectCast(RptItemDetails.Items(j).FindControl("hidantibioticsnames"), HtmlInputHidden).Value
+                            dr("AntbioticsCode") = DirectCast(RptItemDetails.Items(j).FindControl("hidantibioticscodes"), HtmlInputHidden).Value
+                            dr("Doze") = DirectCast(RptItemDetails.Items(j).FindControl("hiddoze"), HtmlInputHidden).Value
+                            dr("Duration") = DirectCast(RptItemDetails.Items(j).FindControl("hidduration"), HtmlInputHidden).Value
 
-                            dr("Saved") = DirectCast(ObjType.Items(j).FindControl("hidSaved"), HtmlInputHidden).Value
+                            dr("Saved") = DirectCast(RptItemDetails.Items(j).FindControl("hidSaved"), HtmlInputHidden).Value
 
-                            If e.CommandArgument = DirectCast(ObjType.Items(j).FindControl("hidItemSlno"), HtmlInputHidden).Value Then
+                            If e.CommandArgument = DirectCast(RptItemDetails.Items(j).FindControl("hidItemSlno"), HtmlInputHidden).Value Then
                                 dr("Removed") = 1
                             Else
-                                dr("Removed") = DirectCast(ObjType.Items(j).FindControl("hidRemoved"), HtmlInputHidden).Value
+                                dr("Removed") = DirectCast(RptItemDetails.Items(j).FindControl("hidRemoved"), HtmlInputHidden).Value
                             End If
-                            dr("Saved") = DirectCast(ObjType.Items(j).FindControl("hidSaved"), HtmlInputHidden).Value
+                            dr("Saved") = DirectCast(RptItemDetails.Items(j).FindControl("hidSaved"), HtmlInputHidden).Value
                             dt.Rows.Add(dr)
                         End If
 
@@ -400,7 +382,6 @@ Public Class LabResult_ResultEntrySerology
                     dt.AcceptChanges()
                     RptItemDetails.DataSource = dt
                     RptItemDetails.DataBind()
-                    ObjType = Nothing
                 Case "ClearItem"
                     Dim ticon As Control = RptItemDetails.Controls(RptItemDetails.Controls.Count - 1).Controls(0)
                     DirectCast(ticon.FindControl("txtantbioticsname"), HtmlInputText).Value = String.Empty
@@ -469,7 +450,7 @@ Public Class LabResult_ResultEntrySerology
             End If
             _genFn.ConvertToDate(DateTime.Now.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture), MicroSco.ProvisionalReceivedDate, "dd/MM/yyyy")
             Dim BillDateTime As Date = New Date
-            If ((DivBillDate.InnerText.Trim.Length > 0)) AndAlso Not _genFn.ConvertToDate(DivBillDate.InnerText.Trim(), BillDateTime, "dd/MM/yyyy") Then
+            If DivBillDate.InnerText.Trim.Length > 0 AndAlso Not _genFn.ConvertToDate(DivBillDate.InnerText.Trim(), BillDateTime, "dd/MM/yyyy") Then
                 _genFn.RunScript(Me, "ShowError('Warning','Error on bill date format');", True)
                 Exit Sub
             End If
@@ -511,7 +492,6 @@ Public Class LabResult_ResultEntrySerology
             Else
                 MicroSco.ProvisionalResult = "N"
             End If
-            LabResult = New MicroscopyResult()
             LabResult = New LabResultBLL().SaveMicroscopyResultEntry(MicroSco)
             If LabResult.ReturnStatus = "T" Then
                 _genFn.RunScript(Me, "ShowError('Info','Data saved successfully')", False)
@@ -625,20 +605,16 @@ Public Class LabResult_ResultEntrySerology
 
 
     Protected Sub btnPrint_ServerClick(sender As Object, e As EventArgs) Handles btnPrint.ServerClick
-        Dim _genFn As New GenFunction
         Try
 
             Dim dtSlip As New DataTable
             Dim resultBLL As New LabResultBLL
             Dim FnName As String
-            Dim ResultTbl As New DataTable
 
-            ResultTbl = resultBLL.GetResultVerification(" ", HttpContext.Current.Session("lbCode"), " and TESTRESULT.PDC_TESTREPTYPE in ('C') and testresult.TSC_PDCODESUB='" & Replace(HidPD_CODE.Value.Trim, "'", "''") & "'  and testresult.BMC_CNT='" & Replace(Request("bmcCnt"), "'", "''") & "'", HttpContext.Current.Session("HoCode"), Request("BmcSlno"), "", False, False, False, "")
+            Dim ResultTbl As DataTable = resultBLL.GetResultVerification(" ", HttpContext.Current.Session("lbCode"), " and TESTRESULT.PDC_TESTREPTYPE in ('C') and testresult.TSC_PDCODESUB='" & Replace(HidPD_CODE.Value.Trim, "'", "''") & "'  and testresult.BMC_CNT='" & Replace(Request("bmcCnt"), "'", "''") & "'", HttpContext.Current.Session("HoCode"), Request("BmcSlno"), "", False, False, False, "")
 
             If ResultTbl.Rows.Count > 0 Then
-                Dim cnt As Integer = 0
-                cnt = 0
-                cnt = DirectCast(ViewState("Rights"), DataTable).Select("CMENU_UNIQUEID='ALLOW_TO_VIEW_HIDDEN_RESU'").Count()
+                Dim cnt As Integer = DirectCast(ViewState("Rights"), DataTable).Select("CMENU_UNIQUEID='ALLOW_TO_VIEW_HIDDEN_RESU'").Count()
 
                 dtSlip.Columns.Add("BmcSlno")
                 dtSlip.Columns.Add("BmcCnt")
@@ -703,17 +679,14 @@ Public Class LabResult_ResultEntrySerology
         End Try
     End Sub
     Protected Sub btnViewpreResult_ServerClick(sender As Object, e As EventArgs) Handles btnViewpreResult.ServerClick
-        Dim _genFn As New GenFunction
         Try
             Dim BmcSlno As String = Request("BmcSlno")
 
-            Dim tabl As New Table
             Dim Dt As DataTable
             Dim MenuBll As MenuBLL = New MenuBLL()
             Dt = MenuBll.GetUserMenuData(HttpContext.Current.Session("HoCode"), HttpContext.Current.Session("UserCode"), HttpContext.Current.Session("UserName"), "LR", "S", "")
 
-            Dim cnt As Integer = 0
-            cnt = DirectCast(Dt, DataTable).Select("CMENU_UNIQUEID='ALLOW_TO_VIEW_HIDDEN_RESU'").Count()
+            Dim cnt As Integer = Dt.Select("CMENU_UNIQUEID='ALLOW_TO_VIEW_HIDDEN_RESU'").Count()
             Dim dtSlip As New DataTable
             dtSlip.Columns.Add("BmcSlno")
             dtSlip.Columns.Add("BmcCnt")
@@ -723,9 +696,8 @@ Public Class LabResult_ResultEntrySerology
             dtSlip.Columns.Add("REPTYPE")
             dtSlip.Columns.Add("PGCODE")
             dtSlip.Columns.Add("SMC_SLNO")
-            Dim Reptb As New DataTable
 
-            Reptb = New LabResultBLL().GetSelectedResultForTempPrint(BmcSlno)
+            Dim Reptb As DataTable = New LabResultBLL().GetSelectedResultForTempPrint(BmcSlno)
 
             For Each dtRow As Object In Reptb.Rows
 
@@ -759,10 +731,8 @@ Public Class LabResult_ResultEntrySerology
                 End If
             Next
             If dtSlip.Rows.Count > 0 Then
-                Dim FnName As String = ""
-                Dim reportType As String = ""
-                reportType = "P"
-                FnName = "ResultPrintPreview.aspx?Page=ResultPreview"
+                Dim reportType As String = "P"
+                Dim FnName As String = "ResultPrintPreview.aspx?Page=ResultPreview"
                 FnName += "&PrintStat=N" + "&Mode=" + reportType
                 Session("PrintData") = dtSlip
                 _genFn.RunScript(Me, "PrintPreview('" & FnName & "');", False)
