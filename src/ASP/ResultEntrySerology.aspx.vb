@@ -459,8 +459,7 @@ Namespace ASP
             ctrl.Cols = 200
             ctrl.Rows = 2
             ' The maxlength limits are applied by the browser: 2495 characters for clinical data
-            ' and diagnosis, and 1995 at 460, 477 and 493 for the reports and opinion. Posted text
-            ' can still be longer.
+            ' and diagnosis, and 1995 for the reports and opinion. Posted text can still be longer.
             CType(ctrl, IAttributeAccessor).SetAttribute("maxlength", "2495")
             CType(ctrl, IAttributeAccessor).SetAttribute("style", "margin: 0px; width: 70%; ")
             Return ctrl
@@ -564,8 +563,7 @@ Namespace ASP
         Private Sub __BuildControl__control5(ByVal __ctrl As Control)
             Dim parser As IParserAccessor = CType(__ctrl, IParserAccessor)
             ' This is the first 1538 characters of the string resource, used as the repeater
-            ' header markup. The footer template emits the matching closing table tag, so the
-            ' header and footer have to be edited together.
+            ' header markup.
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(0, 1538, True))
         End Sub
 
@@ -642,8 +640,7 @@ Namespace ASP
         Public Sub __DataBind__control10(ByVal sender As Object, ByVal e As Global.System.EventArgs)
             Dim target As DataBoundLiteralControl = CType(sender, DataBoundLiteralControl)
             Dim container As RepeaterItem = CType(target.BindingContainer, RepeaterItem)
-            ' The dose column is read from a field named "Doze", and its hidden copy is set at
-            ' 613.
+            ' The dose column is read from a field named "Doze", and so is its hidden copy, hiddoze.
             target.SetDataBoundString(0, Global.System.Convert.ToString(container.DataItem("Doze"), Global.System.Globalization.CultureInfo.CurrentCulture))
         End Sub
 
@@ -759,7 +756,7 @@ Namespace ASP
             CType(ctrl, IAttributeAccessor).SetAttribute("Style", "padding: 2px; cursor: pointer;" & vbCrLf & "                                                        margin-top: 0px;")
             ' ImageButtons inside a Repeater bubble their command to the repeater's ItemCommand
             ' event. The handler tells the actions apart by these names: EditItem here, DeleteItem
-            ' at 724, and AddRow and ClearItem in the footer.
+            ' on imgDelete, and AddRow and ClearItem in the footer.
             ctrl.CommandName = "EditItem"
             ctrl.CssClass = "NewButton Edit"
             ctrl.ID = "imgEdit"
@@ -802,9 +799,8 @@ Namespace ASP
             ' Control order inside a row sets the cell layout. Cell one holds the name and the two
             ' hidden name and code fields. Cell two holds the dose, cell three the duration, cell
             ' four the row number, Saved, Removed and Edit, and cell five Delete.
-            Dim nameLiteral As DataBoundLiteralControl = Me.__BuildControl__control7()
             Dim parser As IParserAccessor = CType(__ctrl, IParserAccessor)
-            parser.AddParsedSubObject(nameLiteral)
+            parser.AddParsedSubObject(Me.__BuildControl__control7())
             parser.AddParsedSubObject(Me.__BuildControl__control8())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                                    "))
             parser.AddParsedSubObject(Me.__BuildControl__control9())
@@ -877,9 +873,9 @@ Namespace ASP
             ctrl.ApplyStyleSheetSkin(Me)
             ctrl.ImageUrl = "../Img/OK.png"
             CType(ctrl, IAttributeAccessor).SetAttribute("Style", "padding: 2px;top:4px;")
-            ' WebControl.TabIndex is a Short, hence the conversion. Tab indexes 11 to 15 place the
-            ' footer entry row between the opinion box (10) and Done By (16).
-            ctrl.TabIndex = CShort(14)
+            ' Tab indexes 11 to 15 place the footer entry row between the opinion box (10) and
+            ' Done By (16).
+            ctrl.TabIndex = 14
             ctrl.CommandName = "AddRow"
             ctrl.CssClass = "NewButton ok"
             ctrl.ID = "imgAdd"
@@ -897,7 +893,7 @@ Namespace ASP
             ctrl.CommandName = "ClearItem"
             ctrl.CssClass = "NewButton"
             ctrl.ID = "imgclear"
-            ctrl.TabIndex = CShort(15)
+            ctrl.TabIndex = 15
             ctrl.ToolTip = "Clear Item"
             Return ctrl
         End Function
@@ -917,7 +913,6 @@ Namespace ASP
             parser.AddParsedSubObject(Me.__BuildControl__control24())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                                </td>" & vbCrLf & "                                                 <td  style=""text-align:left;"">" & vbCrLf & "                                                    "))
             parser.AddParsedSubObject(Me.__BuildControl__control25())
-            ' The footer emits the closing tag of the antibiotics table as well as its own row.
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                                </td>" & vbCrLf & "                                            </tr>" & vbCrLf & "                                            </table>" & vbCrLf & "                                        "))
         End Sub
 
