@@ -1,6 +1,6 @@
 Imports Xunit
 
-''' <summary>Job 3: the antibiotics list (RptItemDetails_ItemCommand).</summary>
+''' <summary>The antibiotics list (RptItemDetails_ItemCommand).</summary>
 Public Class AntibioticsTests
 
     <Fact>

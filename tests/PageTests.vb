@@ -1,7 +1,7 @@
 Imports System.Net.Http
 Imports Xunit
 
-''' <summary>Jobs 1 and 2: the sign-in guard and opening the page for a billed test.</summary>
+''' <summary>The sign-in guard and opening the page for a billed test.</summary>
 Public Class PageTests
 
     <Fact>

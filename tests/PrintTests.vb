@@ -1,7 +1,7 @@
 Imports System.Net.Http
 Imports Xunit
 
-''' <summary>Jobs 5 and 6: Print and View Previous, and the rules on which results go to the preview.</summary>
+''' <summary>Print and View Previous, and the rules on which results go to the preview.</summary>
 Public Class PrintTests
 
     Private Shared Sub SetResult(ByVal bill As String, ByVal cnt As String, ByVal entered As String, Optional ByVal hidden As String = "N", Optional ByVal printed As String = "N")

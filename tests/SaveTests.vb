@@ -1,6 +1,6 @@
 Imports Xunit
 
-''' <summary>Job 4: Save (ValidatePage, the date checks and SaveMicroscopyResultEntry).</summary>
+''' <summary>Save (ValidatePage, the date checks and SaveMicroscopyResultEntry).</summary>
 Public Class SaveTests
 
     <Fact>
